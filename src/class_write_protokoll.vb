@@ -1,0 +1,183 @@
+Public Class class_write_protokoll
+    Implements IDisposable
+
+    Private zeit As DateTime = Nothing
+    Private nameProtokoll As String
+
+    Public Sub New(ByVal nameP)
+        nameProtokoll = nameP
+    End Sub
+
+    Public Sub zeigeProtokoll()
+        Try
+            Form1.ListBox1.Items.Clear()
+            If System.IO.Directory.Exists(Me.nameProtokoll) = False Then
+                Form1.ListBox1.Items.Add("noch keine Datei vorhanden.")
+                Return
+            End If
+            ' Get the latest file name the simple way.
+            Dim latestFile As System.IO.FileInfo
+            Dim latestDateTime As String = ""
+            Dim dirInfo As New System.IO.DirectoryInfo(Me.nameProtokoll)
+            For Each latestFile In dirInfo.GetFiles("*.txt")
+                latestDateTime = latestFile.FullName
+            Next
+
+            If latestDateTime <> "" Then
+                Dim fFilInfo As New System.IO.FileInfo(latestDateTime)
+                Dim anz As Integer = 0
+                If Not fFilInfo.Exists Then
+                    Return
+                End If
+                Dim fs As System.IO.FileStream = New System.IO.FileStream(latestDateTime, System.IO.FileMode.Open)
+                '#####################################################################################
+                Dim r As System.IO.StreamReader = New System.IO.StreamReader(fs)
+                Dim protokollText As String = r.ReadToEnd
+                r.Close()
+                fs.Close()
+                Dim liste() As String = protokollText.Split(vbCr)
+
+                For i As Integer = liste.Length - 1 To liste.Length - 1 - Math.Min(30, liste.Length - 1) Step -1
+                    If liste(i).Length > 1 Then Form1.ListBox1.Items.Add(liste(i).Trim)
+                Next
+            Else
+                Form1.ListBox1.Items.Add("noch keine Datei vorhanden.")
+            End If
+
+
+        Catch ex As Exception
+            MsgBox("F classP zeigeProtokoll " & ex.Message)
+        End Try
+    End Sub
+
+    Public Sub schreibeProtokoll(ByVal inpuText As String)
+        If Me.nameProtokoll = "" Or inpuText = "" Then
+            Return
+        End If
+        Dim Pfad As String = Me.nameProtokoll
+
+        Try
+            If Pfad.Substring(Pfad.Length - 1) <> "\" Then
+                Pfad = Pfad + "\"
+            End If
+
+            Dim vData As New System.IO.DirectoryInfo(Pfad)
+            If Not vData.Exists Then
+                vData.Create()
+            End If
+            Me.zeit = Now
+            '                            ixriroFileWatcher_protokoll2010_02_11.txt
+            Me.nameProtokoll = vData.FullName + "ixriroFileWatcher_protokoll" & _
+            Me.zeit.Year & "_" & fuelleNull2(Me.zeit.Month) & "_" & fuelleNull2(Me.zeit.Day) & ".txt"
+            ' oeffne Datei zum anhängen
+            Dim fs2 As New System.IO.FileStream(Me.nameProtokoll, IO.FileMode.Append)
+            AddText(fs2, Now.ToString & "_" & inpuText & vbCrLf)
+            fs2.Close()
+        Catch ex As Exception
+            MsgBox("Fehler bei Protokoll" & ex.Message)
+        End Try
+
+    End Sub
+
+    Public Sub schreibeError(ByVal inpuText As String)
+        If Form1.TextBox1.Text = "" Or inpuText = "" Then
+            Return
+        End If
+        Dim Pfad As String = Form1.TextBox1.Text
+
+        Try
+            If Pfad.Substring(Pfad.Length - 1) <> "\" Then
+                Pfad = Pfad + "\"
+            End If
+            Pfad = Pfad & "error\"
+            Dim vData As New System.IO.DirectoryInfo(Pfad)
+            If Not vData.Exists Then
+                vData.Create()
+            End If
+            Me.zeit = Now
+            Me.nameProtokoll = vData.FullName + "webcam_error" & _
+            Me.zeit.Year & "_" & fuelleNull2(Me.zeit.Month) & "_" & fuelleNull2(Me.zeit.Day) & ".txt"
+            ' oeffne Datei zum anhängen
+            Dim fs2 As New System.IO.FileStream(Me.nameProtokoll, IO.FileMode.Append)
+            AddText(fs2, Now.ToString & "_" & inpuText & vbCrLf)
+            fs2.Close()
+        Catch ex As Exception
+            MsgBox("Fehler bei Protokoll" & ex.Message)
+        End Try
+
+    End Sub
+
+    Private Shared Sub AddText(ByVal fs As System.IO.FileStream, ByVal value As String)
+        ' In Bytes umwandeln und in fs speichern
+        Dim Text As Byte() = New System.Text.UTF8Encoding(True).GetBytes(value)
+        fs.Write(Text, 0, Text.Length)
+    End Sub
+    Private Function fuelleNull2(ByVal wert As String)
+        Try
+            While wert.Length < 2
+                wert = "0" & wert
+            End While
+        Catch ex As Exception
+        End Try
+        Return wert
+    End Function
+
+#Region "IDisposable Support"
+
+    Private ThisPropertyValue As Integer
+
+    Property ThisProperty() As Integer
+        Get
+            CheckIfDisposed()
+            Return ThisPropertyValue
+        End Get
+        Set(ByVal value As Integer)
+            CheckIfDisposed()
+            ThisPropertyValue = value
+        End Set
+    End Property
+
+
+    Private disposed As Boolean = False ' To detect redundant calls
+
+
+#Region "disposal"
+
+    Public Overloads Sub Dispose() Implements IDisposable.Dispose
+        Dispose(True)
+        GC.SuppressFinalize(Me)
+
+    End Sub
+    Public Sub CheckIfDisposed()
+        If Me.disposed Then
+            Throw New ObjectDisposedException(Me.GetType().ToString(), _
+                "This object has been disposed.")
+        End If
+    End Sub
+
+    ' Dispose(disposing As Boolean) executes in two distinct scenarios.
+    ' If disposing equals true, the method has been called directly
+    ' or indirectly by a user's code. Managed and unmanaged resources
+    ' can be disposed.
+    ' If disposing equals false, the method has been called by the 
+    ' runtime from inside the finalizer and you should not reference 
+    ' other objects. Only unmanaged resources can be disposed.
+    Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
+        ' Check to see if Dispose has already been called. 
+        If Not Me.disposed Then
+            ' If disposing equals true, dispose all managed 
+            ' and unmanaged resources. 
+            If disposing Then
+                ' Dispose managed resources.
+            End If
+
+            MyBase.Finalize()
+        End If
+        Me.disposed = True
+    End Sub
+
+#End Region
+
+#End Region
+
+End Class
