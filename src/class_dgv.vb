@@ -94,7 +94,7 @@ Public Class class_dgv
         End Using
 
         Form1.dgv1.Rows.Clear()
-        Dim Pfadsamml = textLesen.Split(vbNewLine)
+        Dim Pfadsamml = Split(textLesen, vbNewLine)
         ' An empty file also splits into one element, so the text check tells "no entry" from "one
         ' entry".
         If UBound(Pfadsamml) = 0 And Not textLesen = "" Then
@@ -121,10 +121,10 @@ Public Class class_dgv
                 Form1.dgv1.Rows.Add(liste)
                 Form1.dgv1.Item(3, anzahlInt).Value = "löschen"
             Next
-            ReDim Preserve Form1.newThread(Form1.anzahlTh.Count)
-            ReDim Preserve Form1.WatchClass(Form1.anzahlTh.Count)
-            ReDim Preserve Form1.checkStart(Form1.anzahlTh.Count)
         End If
+        ReDim Preserve Form1.newThread(Form1.anzahlTh.Count)
+        ReDim Preserve Form1.WatchClass(Form1.anzahlTh.Count)
+        ReDim Preserve Form1.checkStart(Form1.anzahlTh.Count)
 
     End Sub
 
