@@ -43,10 +43,11 @@ Public Class class_FileWatcher
             fswChanged.EnableRaisingEvents = True
 
             ' The watcher is only held locally; this loop keeps the method running while events
-            ' are raised and stops once beenden sets checkRun.
+            ' are raised, and once beenden sets checkRun the watcher is disposed so no event follows.
             Do
                 Thread.Sleep(1)
             Loop Until checkRun = True
+            fswChanged.Dispose()
         Catch err As Exception
             MsgBox("class_FileWatcher " & err.StackTrace)
         End Try
