@@ -120,6 +120,8 @@ Public Class Form1Tests
         f.Button3.PerformClick()
         Assert.All(Enumerable.Range(0, anzahl), Sub(k) Assert.True(f.checkStart(k)))
         f.Button4.PerformClick()
+        ' The watcher threads end before the folder is deleted.
+        Assert.All(Enumerable.Range(0, anzahl), Sub(k) f.newThread(k).Join())
     End Sub
 
     <Fact>
@@ -138,7 +140,7 @@ Public Class Form1Tests
         Assert.DoesNotContain("a.txt", text)
 
         f.Button4.PerformClick()
-        Threading.Thread.Sleep(200)
+        f.newThread(0).Join()
         File.WriteAllText(Path.Combine(ordner, "c.log"), "c")
         Threading.Thread.Sleep(1000)
         Assert.DoesNotContain("c.log", protokoll())
