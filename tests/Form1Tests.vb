@@ -121,7 +121,9 @@ Public Class Form1Tests
         Assert.All(Enumerable.Range(0, anzahl), Sub(k) Assert.True(f.checkStart(k)))
         f.Button4.PerformClick()
         ' The watcher threads end before the folder is deleted.
-        Assert.All(Enumerable.Range(0, anzahl), Sub(k) f.newThread(k).Join())
+        For k As Integer = 0 To anzahl - 1
+            f.newThread(k).Join()
+        Next
     End Sub
 
     <Fact>
