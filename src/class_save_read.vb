@@ -45,6 +45,7 @@ Public Class class_save_read
             fs.Write(Text, 0, Text.Length)
             fs.Dispose()
         Catch EE As Exception
+            Throw
         End Try
 
     End Sub
@@ -101,6 +102,9 @@ Public Class class_save_read
     End Function
     Public Function checkPerPASS(ByVal inputPfad, ByVal inputPassKlartext) As Boolean
         Dim gespassword As String = leseIniK_Crypt(inputPfad)
+        If gespassword = "" Then
+            Return False
+        End If
         If gespassword.Trim = inputPassKlartext Then
             Return True
         Else

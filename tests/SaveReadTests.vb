@@ -40,6 +40,7 @@ Public Class SaveReadTests
             rd.schreibeIniK_Crypt(datei, "Kennwort")
             Assert.True(rd.checkPerPASS(datei, "Kennwort"))
             Assert.False(rd.checkPerPASS(datei, "anderes"))
+            Assert.False(rd.checkPerPASS(Path.Combine(tmp, "fehlt.ini"), ""))
 
             Dim antwort = BitConverter.ToString(MD5.Create().ComputeHash(Text.Encoding.ASCII.GetBytes("1234Kennwort"))).Replace("-", "").ToLower()
             Assert.True(rd.checkPerAPOP("1234", datei, antwort))
