@@ -3,6 +3,8 @@ Public Class class_write_protokoll
 
     Private zeit As DateTime = Nothing
     Private nameProtokoll As String
+    ' The watchers' events arrive on several threads at once; the protocol file is opened by one at a time.
+    Private Shared ReadOnly sperre As New Object
 
     Public Sub New(ByVal nameP)
         nameProtokoll = nameP
@@ -15,12 +17,12 @@ Public Class class_write_protokoll
                 Form1.ListBox1.Items.Add("noch keine Datei vorhanden.")
                 Return
             End If
-            ' Get the latest file name the simple way.
+            ' Get the latest file name the simple way: the names end in the date, so the greatest is the newest.
             Dim latestFile As System.IO.FileInfo
             Dim latestDateTime As String = ""
             Dim dirInfo As New System.IO.DirectoryInfo(Me.nameProtokoll)
             For Each latestFile In dirInfo.GetFiles("*.txt")
-                latestDateTime = latestFile.FullName
+                If latestFile.FullName > latestDateTime Then latestDateTime = latestFile.FullName
             Next
 
             If latestDateTime <> "" Then
@@ -29,12 +31,15 @@ Public Class class_write_protokoll
                 If Not fFilInfo.Exists Then
                     Return
                 End If
-                Dim fs As System.IO.FileStream = New System.IO.FileStream(latestDateTime, System.IO.FileMode.Open)
-                '#####################################################################################
-                Dim r As System.IO.StreamReader = New System.IO.StreamReader(fs)
-                Dim protokollText As String = r.ReadToEnd
-                r.Close()
-                fs.Close()
+                Dim protokollText As String
+                SyncLock sperre
+                    Using fs As System.IO.FileStream = New System.IO.FileStream(latestDateTime, System.IO.FileMode.Open)
+                        '#####################################################################################
+                        Using r As System.IO.StreamReader = New System.IO.StreamReader(fs)
+                            protokollText = r.ReadToEnd
+                        End Using
+                    End Using
+                End SyncLock
                 Dim liste() As String = protokollText.Split(vbCr)
 
                 For i As Integer = liste.Length - 1 To liste.Length - 1 - Math.Min(30, liste.Length - 1) Step -1
@@ -67,12 +72,14 @@ Public Class class_write_protokoll
             End If
             Me.zeit = Now
             '                            ixriroFileWatcher_protokoll2010_02_11.txt
-            Me.nameProtokoll = vData.FullName + "ixriroFileWatcher_protokoll" & _
+            Dim nameDatei As String = vData.FullName + "ixriroFileWatcher_protokoll" & _
             Me.zeit.Year & "_" & fuelleNull2(Me.zeit.Month) & "_" & fuelleNull2(Me.zeit.Day) & ".txt"
             ' oeffne Datei zum anhängen
-            Dim fs2 As New System.IO.FileStream(Me.nameProtokoll, IO.FileMode.Append)
-            AddText(fs2, Now.ToString & "_" & inpuText & vbCrLf)
-            fs2.Close()
+            SyncLock sperre
+                Using fs2 As New System.IO.FileStream(nameDatei, IO.FileMode.Append)
+                    AddText(fs2, Now.ToString & "_" & inpuText & vbCrLf)
+                End Using
+            End SyncLock
         Catch ex As Exception
             MsgBox("Fehler bei Protokoll" & ex.Message)
         End Try
@@ -95,12 +102,12 @@ Public Class class_write_protokoll
                 vData.Create()
             End If
             Me.zeit = Now
-            Me.nameProtokoll = vData.FullName + "webcam_error" & _
+            Dim nameDatei As String = vData.FullName + "webcam_error" & _
             Me.zeit.Year & "_" & fuelleNull2(Me.zeit.Month) & "_" & fuelleNull2(Me.zeit.Day) & ".txt"
             ' oeffne Datei zum anhängen
-            Dim fs2 As New System.IO.FileStream(Me.nameProtokoll, IO.FileMode.Append)
-            AddText(fs2, Now.ToString & "_" & inpuText & vbCrLf)
-            fs2.Close()
+            Using fs2 As New System.IO.FileStream(nameDatei, IO.FileMode.Append)
+                AddText(fs2, Now.ToString & "_" & inpuText & vbCrLf)
+            End Using
         Catch ex As Exception
             MsgBox("Fehler bei Protokoll" & ex.Message)
         End Try

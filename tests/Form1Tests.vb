@@ -156,14 +156,44 @@ Public Class Form1Tests
         Assert.Equal({"noch keine Datei vorhanden."}, f.ListBox1.Items.Cast(Of String).ToArray())
 
         f.TextBox1.Text = tmp
+        ' Earlier days' files, made before and after today's: the newest by name is shown.
+        File.WriteAllText(Path.Combine(tmp, "ixriroFileWatcher_protokoll2000_01_01.txt"), "alt")
         For Each zeile In {"erste", "zweite"}
             Using fr As New class_write_protokoll(tmp)
                 fr.schreibeProtokoll(zeile)
             End Using
         Next
+        File.WriteAllText(Path.Combine(tmp, "ixriroFileWatcher_protokoll2000_01_02.txt"), "alt")
         f.Button5.PerformClick()
         Assert.Equal(2, f.ListBox1.Items.Count)
         Assert.EndsWith("_zweite", f.ListBox1.Items(0))
+
+        ' After writing, the same instance still shows the protocol folder.
+        Using fr As New class_write_protokoll(tmp)
+            fr.schreibeProtokoll("dritte")
+            fr.zeigeProtokoll()
+        End Using
+        Assert.EndsWith("_dritte", f.ListBox1.Items(0))
+    End Sub
+
+    <Fact>
+    Public Sub ProtocolLines_FromSeveralThreadsAtOnce_AllLand()
+        Dim schreiber = Enumerable.Range(0, 4).Select(Function(n) New Threading.Thread(
+            Sub()
+                For j As Integer = 1 To 250
+                    Using fr As New class_write_protokoll(tmp)
+                        fr.schreibeProtokoll("gleichzeitig")
+                    End Using
+                Next
+            End Sub) With {.IsBackground = True}).ToArray()
+        For Each t In schreiber
+            t.Start()
+        Next
+        ' A line that can't be written ends in a message box, which holds its thread.
+        For Each t In schreiber
+            Assert.True(t.Join(10000))
+        Next
+        Assert.Equal(1000, protokoll().Split({vbCrLf}, StringSplitOptions.RemoveEmptyEntries).Count(Function(z) z.EndsWith("_gleichzeitig")))
     End Sub
 
     <Fact>
@@ -171,8 +201,14 @@ Public Class Form1Tests
         Dim f = startForm1("")
         f.TextBox1.Text = tmp
         Using fr As New class_write_protokoll(tmp)
+            fr.schreibeProtokoll("vorher")
+        End Using
+        Using fr As New class_write_protokoll(tmp)
             fr.schreibeError("kaputt")
+            ' The same instance still shows the protocol, not the error file.
+            fr.zeigeProtokoll()
         End Using
         Assert.Contains("_kaputt", File.ReadAllText(Directory.GetFiles(Path.Combine(tmp, "error")).Single()))
+        Assert.EndsWith("_vorher", f.ListBox1.Items(0))
     End Sub
 End Class
