@@ -30,24 +30,25 @@ Public Class class_FileWatcher
     ''' </summary>
     Public Sub startCFW()
         Try
-            Dim fswChanged As New FileSystemWatcher
-            fswChanged.Path = obj.pfad.trim
-            fswChanged.Filter = obj.filter.trim
-            fswChanged.IncludeSubdirectories = obj.uvz
+            Using fswChanged As New FileSystemWatcher
+                fswChanged.Path = obj.pfad.trim
+                fswChanged.Filter = obj.filter.trim
+                fswChanged.IncludeSubdirectories = obj.uvz
 
-            AddHandler fswChanged.Changed, AddressOf OnChangedCh
-            AddHandler fswChanged.Created, AddressOf OnChangedCr
-            AddHandler fswChanged.Deleted, AddressOf OnChangedDel
-            AddHandler fswChanged.Renamed, AddressOf OnRenamed
+                AddHandler fswChanged.Changed, AddressOf OnChangedCh
+                AddHandler fswChanged.Created, AddressOf OnChangedCr
+                AddHandler fswChanged.Deleted, AddressOf OnChangedDel
+                AddHandler fswChanged.Renamed, AddressOf OnRenamed
 
-            fswChanged.EnableRaisingEvents = True
+                fswChanged.EnableRaisingEvents = True
 
-            ' The watcher is only held locally; this loop keeps the method running while events
-            ' are raised, and once beenden sets checkRun the watcher is disposed so no event follows.
-            Do
-                Thread.Sleep(1)
-            Loop Until checkRun = True
-            fswChanged.Dispose()
+                ' The watcher is only held locally; this loop keeps the method running while events
+                ' are raised, and once beenden sets checkRun (or an error ends it) the watcher is disposed
+                ' so no event follows.
+                Do
+                    Thread.Sleep(1)
+                Loop Until checkRun = True
+            End Using
         Catch err As Exception
             MsgBox("class_FileWatcher " & err.StackTrace)
         End Try
