@@ -69,17 +69,20 @@ Public Class class_FileWatcher
                 ' Minute and second joined without padding, e.g. 14:05:07 gives "57".
                 Dim zeit = (tmp.Minute & tmp.Second).ToString
                 ' Skips a Changed event for the same path within the same zeit value, as one save
-                ' often raises several Changed events.
-                For Each strK As String In slwrite.Values
-                    If strK = "" & zeit & "" & e.FullPath Then
-                        Return
-                    End If
-                Next
+                ' often raises several Changed events. Events can arrive on several threads at once,
+                ' so one at a time looks at slwrite.
+                SyncLock slwrite
+                    For Each strK As String In slwrite.Values
+                        If strK = "" & zeit & "" & e.FullPath Then
+                            Return
+                        End If
+                    Next
 
-                ' Only the latest entry is kept, so count is always 0 here.
-                slwrite.Clear()
-                count = slwrite.Count
-                slwrite.Add(count, zeit & "" & e.FullPath)
+                    ' Only the latest entry is kept, so count is always 0 here.
+                    slwrite.Clear()
+                    count = slwrite.Count
+                    slwrite.Add(count, zeit & "" & e.FullPath)
+                End SyncLock
                 fr.schreibeProtokoll("Changed: " & e.FullPath)
             Catch err As Exception
 
