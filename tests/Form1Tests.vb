@@ -46,7 +46,10 @@ Public Class Form1Tests
     Private Function protokoll() As String
         Dim text As String = ""
         For Each datei As String In Directory.GetFiles(tmp, "*.txt")
-            text &= File.ReadAllText(datei)
+            ' Shared for writing, so a watcher thread can still append meanwhile.
+            Using r As New StreamReader(New FileStream(datei, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                text &= r.ReadToEnd()
+            End Using
         Next
         Return text
     End Function
