@@ -64,24 +64,22 @@ Public Class class_FileWatcher
     Private Sub OnChangedCh(ByVal source As Object, ByVal e As FileSystemEventArgs)
         Using fr As New class_write_protokoll(pfadP)
             Try
-                Dim count As Integer
                 Dim tmp As Date = Date.Now
                 ' Minute and second joined without padding, e.g. 14:05:07 gives "57".
-                Dim zeit = (tmp.Minute & tmp.Second).ToString
+                Dim zeit = tmp.Minute & tmp.Second
                 ' Skips a Changed event for the same path within the same zeit value, as one save
                 ' often raises several Changed events. Events can arrive on several threads at once,
                 ' so one at a time looks at slwrite.
                 SyncLock slwrite
                     For Each strK As String In slwrite.Values
-                        If strK = "" & zeit & "" & e.FullPath Then
+                        If strK = zeit & e.FullPath Then
                             Return
                         End If
                     Next
 
-                    ' Only the latest entry is kept, so count is always 0 here.
+                    ' Only the latest entry is kept, so its key is always 0.
                     slwrite.Clear()
-                    count = slwrite.Count
-                    slwrite.Add(count, zeit & "" & e.FullPath)
+                    slwrite.Add(slwrite.Count, zeit & e.FullPath)
                 End SyncLock
                 fr.schreibeProtokoll("Changed: " & e.FullPath)
             Catch err As Exception
