@@ -22,7 +22,7 @@ Public Class class_crypt
 
             For Each letter As Char In letters
                 Dim integer_value As Integer = Asc(letter)
-                strTmp &= CChar(Chr(integer_value Xor integer_code)).ToString & "\"
+                strTmp &= Chr(integer_value Xor integer_code) & "\"
             Next
             strTmp &= integer_code.ToString
             Return strTmp
