@@ -9,8 +9,7 @@ Public Class class_dgv
     Private disposedValue As Boolean = False        ' To detect redundant calls
 
     Sub createDGV()
-        Dim dgvInt As New Integer
-        dgvInt = 0
+        Dim dgvInt As Integer = 0
         Dim dgvTextColumn1 As New DataGridViewTextBoxColumn
 
         dgvTextColumn1.Name = "Verzeichnis"
@@ -18,12 +17,12 @@ Public Class class_dgv
         dgvTextColumn1.ReadOnly = True
         dgvTextColumn1.Resizable = DataGridViewTriState.False
 
-        Dim dgvBtnRun As New DataGridViewCheckBoxColumn
-        dgvBtnRun.Name = "UVZ"
-        dgvBtnRun.DataPropertyName = "anzahl"
-        dgvBtnRun.ReadOnly = True
-        dgvBtnRun.Resizable = DataGridViewTriState.False
-        dgvBtnRun.Width = 40
+        Dim dgvCheckBoxColumn As New DataGridViewCheckBoxColumn
+        dgvCheckBoxColumn.Name = "UVZ"
+        dgvCheckBoxColumn.DataPropertyName = "anzahl"
+        dgvCheckBoxColumn.ReadOnly = True
+        dgvCheckBoxColumn.Resizable = DataGridViewTriState.False
+        dgvCheckBoxColumn.Width = 40
         dgvInt = dgvInt + 40
 
         Dim dgvTextColumn3 As New DataGridViewTextBoxColumn
@@ -48,7 +47,7 @@ Public Class class_dgv
         ' The add order fixes the column indices; addRows and loadPfade write the button text into
         ' column 3.
         Form1.dgv1.Columns.Add(dgvTextColumn1)
-        Form1.dgv1.Columns.Add(dgvBtnRun)
+        Form1.dgv1.Columns.Add(dgvCheckBoxColumn)
         Form1.dgv1.Columns.Add(dgvTextColumn3)
         Form1.dgv1.Columns.Add(dgvButtonColumn)
     End Sub
