@@ -19,21 +19,20 @@ Public Class class_write_protokoll
             End If
             ' Get the latest file name the simple way: the names end in the date, so the greatest is the newest.
             Dim latestFile As System.IO.FileInfo
-            Dim latestDateTime As String = ""
+            Dim latestFileName As String = ""
             Dim dirInfo As New System.IO.DirectoryInfo(Me.nameProtokoll)
             For Each latestFile In dirInfo.GetFiles("*.txt")
-                If latestFile.FullName > latestDateTime Then latestDateTime = latestFile.FullName
+                If latestFile.FullName > latestFileName Then latestFileName = latestFile.FullName
             Next
 
-            If latestDateTime <> "" Then
-                Dim fFilInfo As New System.IO.FileInfo(latestDateTime)
-                Dim anz As Integer = 0
+            If latestFileName <> "" Then
+                Dim fFilInfo As New System.IO.FileInfo(latestFileName)
                 If Not fFilInfo.Exists Then
                     Return
                 End If
                 Dim protokollText As String
                 SyncLock sperre
-                    Using fs As System.IO.FileStream = New System.IO.FileStream(latestDateTime, System.IO.FileMode.Open)
+                    Using fs As System.IO.FileStream = New System.IO.FileStream(latestFileName, System.IO.FileMode.Open)
                         '#####################################################################################
                         Using r As System.IO.StreamReader = New System.IO.StreamReader(fs)
                             protokollText = r.ReadToEnd
