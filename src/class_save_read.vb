@@ -17,7 +17,7 @@ Public Class class_save_read
                 AddText(fss, Textinhalt)
             End Using
         Catch ex As Exception
-            MsgBox("Fehler schreibe schreibeIniKomplett " & ex.StackTrace.ToString)
+            MsgBox("Fehler schreibe schreibeIniKomplett " & ex.StackTrace)
             Return False
         End Try
         Return True
@@ -39,14 +39,10 @@ Public Class class_save_read
     End Sub
 
     Private Shared Sub AddText(ByVal fs As System.IO.FileStream, ByVal value As String)
-        Try
-            'In Bytes umwandeln und in fs schreiben
-            Dim Text As Byte() = New System.Text.UTF8Encoding(True).GetBytes(value)
-            fs.Write(Text, 0, Text.Length)
-            fs.Dispose()
-        Catch EE As Exception
-            Throw
-        End Try
+        'In Bytes umwandeln und in fs schreiben
+        Dim Text As Byte() = New System.Text.UTF8Encoding(True).GetBytes(value)
+        fs.Write(Text, 0, Text.Length)
+        fs.Dispose()
 
     End Sub
     ' #####################################################################################
@@ -117,7 +113,7 @@ Public Class class_save_read
             Return False
         End If
         Dim pwdMD5text As String = zeitStempel & gespassword
-        If StringToHash(pwdMD5text).ToString.ToLower = inputPassMD5 Then
+        If StringToHash(pwdMD5text).ToLower = inputPassMD5 Then
             Return True
         Else
             Return False
