@@ -62,7 +62,6 @@ Public Class class_message_dialog
     End Sub
 
     Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
-        Static reentrant As Boolean = False
         If Not disposed Then
             If disposing Then
                 ' Since Dispose was call and not garbage collection for this
