@@ -3,15 +3,15 @@ Public Class class_delOldProcess
   
     Public Sub New()
 
-        Dim proess As String
+        Dim prozessName As String
         Dim dateiname As String
         Dim sortiere As New SortedList()
         Dim ii As Integer
         dateiname = System.IO.Path.GetFileName(Application.ExecutablePath)
-        proess = dateiname.Substring(0, dateiname.Length - 4)
+        prozessName = dateiname.Substring(0, dateiname.Length - 4)
         ii = 0
         Try
-            Dim AnzP() As Process = Process.GetProcessesByName(proess)
+            Dim AnzP() As Process = Process.GetProcessesByName(prozessName)
             For Each P As Process In AnzP
                 ii = sortiere.Count
                 sortiere.Add(ii, New meinArg(P.StartTime.ToFileTime, P.Id))
@@ -35,7 +35,7 @@ Public Class class_delOldProcess
 
             If neuer_prozess = "" Or sortiere.Count = 1 Then Return
 
-            AnzP = Process.GetProcessesByName(proess)
+            AnzP = Process.GetProcessesByName(prozessName)
             For Each P As Process In AnzP
                 If Not (neuer_prozess = P.StartTime.ToFileTime) Then
                     P.Kill()
