@@ -1,7 +1,7 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' The jobs of the main window, through the default instance Form1 as the program uses it.
+''' What the main window does, through the default instance Form1 as the program uses it.
 ''' </summary>
 Public Class Form1Tests
     Implements IDisposable
